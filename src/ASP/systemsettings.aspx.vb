@@ -14,6 +14,7 @@ Namespace ASP
 <System.Runtime.CompilerServices.CompilerGlobalScope>
 Public Class setup_systemsettings_aspx
     Inherits Global.setup_systemsettings
+    Implements System.Web.SessionState.IRequiresSessionState
 
     ''' <summary>
     ''' Shared across every instance in the application domain. It is set once the first page object
@@ -1912,7 +1913,6 @@ Public Class setup_systemsettings_aspx
         MyBase.FrameworkInitialize()
         __BuildControlTree(Me)
         AddWrappedFileDependencies(__fileDependencies)
-        Me.ValidateRequestMode = Global.System.Web.UI.ValidateRequestMode.Disabled
     End Sub
 
     ''' <summary>
