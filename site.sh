@@ -54,6 +54,7 @@ http {
       fastcgi_pass 127.0.0.1:$fcgi;
       include /etc/nginx/fastcgi_params;
       fastcgi_param PATH_INFO "";
+      fastcgi_param HTTP_HOST \$host:\$server_port;
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
     }
   }
@@ -66,7 +67,7 @@ CONF
   nohup mono "$out/directory/DirectoryStandIn.exe" ${accounts:+"$(realpath "$accounts")"} > "$run/directory.log" 2>&1 &
   echo $! >> "$run/pids"
   for _ in $(seq 100); do
-    curl -sf -o /dev/null "http://127.0.0.1:$port/App_Themes/styling.css" && { echo "serving http://127.0.0.1:$port/setup/systemsettings.aspx"; return 0; }
+    curl -sf -o /dev/null "http://127.0.0.1:$port/App_Themes/styling.css" && (: < /dev/tcp/127.0.0.1/389) 2>/dev/null && { echo "serving http://127.0.0.1:$port/setup/systemsettings.aspx"; return 0; }
     sleep 0.2
   done
   echo "the site did not start; see $run" >&2
@@ -84,7 +85,10 @@ stop() {
 run_tests() {
   build
   dotnet build "$here/tests/Tests.vbproj" -c Release -o "$out/tests" -nologo -v q
-  mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" "$out/tests/Tests.dll" -parallel none
+  local status=0
+  mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" "$out/tests/Tests.dll" -parallel none -xml "$out/results.xml" || status=$?
+  sed -n 's/.*<assembly [^>]* passed="\([0-9]*\)" failed="\([0-9]*\)".*/\1 passed, \2 failed/p' "$out/results.xml"
+  return $status
 }
 
 case "${1:-}" in
