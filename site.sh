@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Builds, lays out, starts and stops the System Settings site, and runs the tests.
-#   bash site.sh build                      build App.dll, the stand-ins and the tests
+#   bash site.sh build                      build App.dll and the stand-ins, and lay out site/ afresh
 #   bash site.sh layout DIR                 lay out a fresh site (web content, bin/, database) in DIR
 #   bash site.sh start [DIR] [PORT] [ACCOUNTS]
 #                                           serve DIR (default site/, laid out when missing) at
@@ -92,7 +92,7 @@ run_tests() {
 }
 
 case "${1:-}" in
-  build) build ;;
+  build) build; stop "$here/site"; layout "$here/site" ;;
   layout) layout "$(realpath -m "$2")" ;;
   start) shift; start "$@" ;;
   stop) shift; stop "$@" ;;
