@@ -64,7 +64,7 @@ CONF
   # thread may still read from it; that thread's ObjectDisposedException would end the whole host
   # (seen in 5 of 300 checks here). Under the legacy policy the host outlives such a thread.
   sed 's|</configuration>|<legacyUnhandledExceptionPolicy enabled="1"/></configuration>|' /etc/mono/config > "$run/mono.config"
-  MONO_OPTIONS="--config $run/mono.config" MONO_MANAGED_WATCHER=disabled MONO_IOMAP=all nohup fastcgi-mono-server4 /applications=/:"$dir" /socket=tcp:127.0.0.1:$fcgi > "$run/fastcgi.log" 2>&1 &
+  (cd "$run" && MONO_OPTIONS="--config $run/mono.config" MONO_MANAGED_WATCHER=disabled MONO_IOMAP=all exec nohup fastcgi-mono-server4 /applications=/:"$dir" /socket=tcp:127.0.0.1:$fcgi > fastcgi.log 2>&1) &
   echo $! > "$run/pids"
   nohup nginx -p "$run" -c "$run/nginx.conf" -g 'daemon off;' > "$run/nginx.log" 2>&1 &
   echo $! >> "$run/pids"
