@@ -85,12 +85,8 @@ Public Class Site
     ''' <summary>The encryption and HMAC keys rebuilt from Secret1..4, shares or halves.</summary>
     Public Function StoredKeys(fips As Boolean) As Byte()()
         Dim join = Function(a As String, b As String) If(fips, a & b, SecretCombiner.Combine(a & vbLf & b).RecoveredTextString)
-        Return {HexBytes(join(AppSetting("Secret1"), Query("SELECT Secret3 FROM SystemSettings"))),
-                HexBytes(join(AppSetting("Secret2"), Query("SELECT Secret4 FROM SystemSettings")))}
-    End Function
-
-    Public Shared Function HexBytes(hex As String) As Byte()
-        Return Enumerable.Range(0, hex.Length \ 2).Select(Function(i) Convert.ToByte(hex.Substring(i * 2, 2), 16)).ToArray()
+        Return {Passwordstate.Crypto.ToHexBytes(join(AppSetting("Secret1"), Query("SELECT Secret3 FROM SystemSettings"))),
+                Passwordstate.Crypto.ToHexBytes(join(AppSetting("Secret2"), Query("SELECT Secret4 FROM SystemSettings")))}
     End Function
 
     ''' <summary>Checks the HMAC and decrypts what AES_Encrypt stored: Base64 of IV, ciphertext and HMAC.</summary>
