@@ -263,7 +263,9 @@ Partial Class setup_systemsettings
 
             ' Must use the same scheme that GenerateNewEncryptionKeys tested and that the join
             ' methods use to rebuild the keys: shares outside FIPS mode, halves in FIPS mode.
-            If CBool(FIPSMode.SelectedValue) = False Then
+            If System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~").AppSettings.Settings("Secret1").Value <> "" Then
+                ' Keys rebuilt from the stored secrets keep them; the join left them in the session.
+            ElseIf CBool(FIPSMode.SelectedValue) = False Then
                 Setup.UpdateInstallLogFile("Started joining split secrets.")
                 SplitKeysIntoSecrets()
                 Setup.UpdateInstallLogFile("Finished joining split secrets.")

@@ -174,7 +174,22 @@ Public Class SystemSettingsTests
         Using site As New Site()
             Dim browser As New Browser(site)
             browser.Get()
+            ' the first Next fails after the secrets and the self-destruct key are written
+            site.Query("CREATE TRIGGER NoLicence BEFORE INSERT ON Licenses BEGIN SELECT RAISE(ABORT, 'no licence'); END")
             browser.Post(Browser.GoodForm(), "NextButton")
+            Assert.Equal(500, browser.Status)
+            site.Query("DROP TRIGGER NoLicence")
+            Dim failedKeys As Byte()() = site.StoredKeys(False)
+            ' the host reads the web.config that the failed Next wrote at its next start, as IIS after its recycle
+            site.Stop()
+            site.Start()
+            browser = New Browser(site)
+            browser.Get()
+            browser.Post(Browser.GoodForm(), "NextButton")
+            Assert.Equal("/setup/createadminaccount.aspx", browser.Location)
+            Assert.Equal(failedKeys, site.StoredKeys(False))
+            Assert.Equal(Site.Decrypt(site.Query("SELECT SelfDestructEncryptionKey FROM SystemSettings"), failedKeys),
+                         Text.RegularExpressions.Regex.Match(File.ReadAllText(site.FilePath("selfdestruct/web.config")), "value=""([0-9A-F]{62})""").Groups(1).Value)
             Dim firstKeys As Byte()() = site.StoredKeys(False)
             Dim secret1 As String = site.AppSetting("Secret1")
             Dim secret2 As String = site.AppSetting("Secret2")

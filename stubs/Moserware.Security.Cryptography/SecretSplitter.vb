@@ -1,8 +1,8 @@
 ' Stand-in for the Moserware.Security.Cryptography secret splitter, which no registry here serves.
 ' A real threshold scheme (Shamir's, over GF(256)) on the message's UTF-8 bytes, with only the
 ' members that the page calls. A share is one line, "x-hexbytes", so it fits an XML attribute value
-' and a database column. The polynomial's coefficients come from a SHA-256 hash of the message, so
-' splitting the same message twice gives the same shares.
+' and a database column. The polynomial's coefficients are random, so splitting the same message
+' twice gives other shares, and shares of different splits don't combine.
 Imports System.Collections.Generic
 Imports System.Security.Cryptography
 Imports System.Text
@@ -17,15 +17,10 @@ Namespace Moserware.Security.Cryptography
             ' coefficients(d)(i) is the factor of x^d for byte i; the constant term is the secret byte
             Dim coefficients(threshold - 1)() As Byte
             coefficients(0) = secret
-            Using hmac As New HMACSHA256(SHA256.Create().ComputeHash(secret))
+            Using random As RandomNumberGenerator = RandomNumberGenerator.Create()
                 For d As Integer = 1 To threshold - 1
-                    Dim stream As New List(Of Byte)
-                    Dim block As Integer = 0
-                    While stream.Count < secret.Length
-                        stream.AddRange(hmac.ComputeHash(BitConverter.GetBytes(d * 65536 + block)))
-                        block += 1
-                    End While
-                    coefficients(d) = stream.GetRange(0, secret.Length).ToArray()
+                    coefficients(d) = New Byte(secret.Length - 1) {}
+                    random.GetBytes(coefficients(d))
                 Next
             End Using
 
