@@ -1109,11 +1109,12 @@ Partial Class setup_systemsettings
         ConfigFile = HttpContext.Current.Server.MapPath("/selfdestruct/web.config")
         Dim sr_ConfigFile As StreamReader = File.OpenText(ConfigFile)
         ConfigContents = sr_ConfigFile.ReadToEnd()
-        ' String.Replace is literal and replaces every "[Key]" in the file. The plain hex key goes
-        ' into the file, while the database holds it passed through AES_Encrypt.
-        SearchFor = "[Key]"
+        ' Replaces the key's value, the "[Key]" placeholder or the key of an earlier run, so the file
+        ' and the database hold the same key. The plain hex key goes into the file, while the
+        ' database holds it passed through AES_Encrypt.
+        SearchFor = "(<add key=""SelfDestructEncryptionKey"" value="")[^""]*"
         Replacewith = NewEncryptionKeyStr
-        MyModifiedFile = ConfigContents.Replace(SearchFor, Replacewith)
+        MyModifiedFile = System.Text.RegularExpressions.Regex.Replace(ConfigContents, SearchFor, "${1}" & Replacewith)
         sr_ConfigFile.Close()
 
         WriteTextFile("/selfdestruct/web.config", MyModifiedFile)
