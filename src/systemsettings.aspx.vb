@@ -86,10 +86,11 @@ Partial Class setup_systemsettings
 
     Sub TestDatabaseConnectivity()
 
+        Dim dbConn As OleDbConnection = Nothing
+        Dim dbCmd As OleDbCommand = Nothing
+
         Try
 
-            Dim dbConn As OleDbConnection
-            Dim dbCmd As OleDbCommand
             Dim strSQL As String = ""
             Dim DatabaseUpdated As String = ""
             Dim RowsAffected As Integer = 0
@@ -106,6 +107,8 @@ Partial Class setup_systemsettings
             dbConn.Dispose()
 
         Catch ex As Exception
+            If dbCmd IsNot Nothing Then dbCmd.Dispose()
+            If dbConn IsNot Nothing Then dbConn.Dispose()
             Session("SQLException") = ex.Message.ToString
             Response.Redirect("/error/dbconnectivityerror3.aspx")
         End Try
