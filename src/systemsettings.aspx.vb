@@ -52,8 +52,7 @@ Partial Class setup_systemsettings
 
             ' An empty LOGON_USER means the request was not authenticated with Windows, so
             ' forms-based authentication is assumed.
-            Dim Dummy As String = LCase(Current.Request.ServerVariables("LOGON_USER"))
-            If Dummy = "" Then
+            If Current.Request.ServerVariables("LOGON_USER") = "" Then
                 Session("FormsBasedAuthentication") = True
             Else
                 Session("FormsBasedAuthentication") = False
@@ -74,11 +73,8 @@ Partial Class setup_systemsettings
 
         Else
             ' keeps the entered passwords in the password fields across postbacks
-            Dim Dummy0 As String = EmergencyAccessPassword.Text
-            EmergencyAccessPassword.Attributes.Add("value", Dummy0)
-
-            Dim Dummy1 As String = ConfirmPassword.Text
-            ConfirmPassword.Attributes.Add("value", Dummy1)
+            EmergencyAccessPassword.Attributes.Add("value", EmergencyAccessPassword.Text)
+            ConfirmPassword.Attributes.Add("value", ConfirmPassword.Text)
         End If
 
     End Sub
