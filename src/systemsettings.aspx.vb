@@ -88,10 +88,8 @@ Partial Class setup_systemsettings
         Try
 
             Dim strSQL As String = ""
-            Dim DatabaseUpdated As String = ""
             Dim RowsAffected As Integer = 0
 
-            DatabaseUpdated = ""
             dbConn = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
             strSQL = "UPDATE [Licenses] SET SupportExpires = NULL WHERE LicenseType = 'Client Access Licenses'"
             dbCmd = New OleDbCommand(strSQL, dbConn)
@@ -393,13 +391,9 @@ Partial Class setup_systemsettings
 
         Dim ConfigFile As String = ""
         Dim ConfigContents As String = ""
-        Dim ConfigString As String = ""
         Dim SearchFor As String = ""
         Dim ReplaceWith As String = ""
         Dim ModifiedConfigFile As String = ""
-        Dim CurrentSection As String = ""
-        Dim Secret1 As String = ""
-        Dim Secret2 As String = ""
 
         Dim config As System.Configuration.Configuration = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~")
         Dim appSettings As AppSettingsSection = TryCast(config.GetSection("appSettings"), AppSettingsSection)
@@ -466,12 +460,10 @@ Partial Class setup_systemsettings
     Public Shared Sub UpdateKeysInSystemSettings()
 
         Dim strSQL As String = ""
-        Dim DatabaseUpdated As String = ""
         Dim RowsAffected As Integer = 0
         Dim dbConn As OleDbConnection
         Dim dbCmd As OleDbCommand
 
-        DatabaseUpdated = ""
         dbConn = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
 
         ' There is no WHERE clause, so every SystemSettings row gets the same secrets. No row is
@@ -549,8 +541,6 @@ Partial Class setup_systemsettings
     End Sub
 
     Public Shared Sub SplitKeysIntoSecrets_FIPS()
-
-        Dim i As Integer = 0
 
         ' Splitting EncryptionKey
         Dim EncryptionKey As String
@@ -801,7 +791,6 @@ Partial Class setup_systemsettings
 
     Public Shared Function Test_New_EncryptionKey_FIPS(EncryptionKey As Object) As Boolean
 
-        Dim i As Integer = 0
         Dim ReturnValue As Boolean = True
 
         ' EncryptionKey
@@ -891,7 +880,6 @@ Partial Class setup_systemsettings
 
     Public Shared Function Test_New_HashKey_FIPS(HashKey As Object) As Boolean
 
-        Dim i As Integer = 0
         Dim ReturnValue As Boolean = True
 
         ' HashKey
@@ -928,7 +916,6 @@ Partial Class setup_systemsettings
 
         Dim strSQL As String = ""
         Dim DatabaseUpdated As Integer = 0
-        Dim Dummy As String = ""
 
         Using dbConn As OleDbConnection = New OleDbConnection("Provider=SQLNCLI11;" & ConfigurationManager.ConnectionStrings("PasswordstateConnectionString").ConnectionString)
 
@@ -982,10 +969,8 @@ Partial Class setup_systemsettings
     ''' </summary>
     Function AuthenticateAccount1(ADDomainNetBIOS As String) As Boolean
 
-        Dim ADPath As String = ""
         Dim ADDomainName As String = ""
         Dim ADAuthenticationType As Integer = 1
-        Dim ADPrivilegedAccountFound As Boolean = False
         Dim Success As Boolean = False
         Dim ADArray As String()
         Dim strUsername As String
