@@ -233,7 +233,7 @@ Partial Class setup_systemsettings
             End If
 
             Setup.UpdateInstallLogFile("Started adding IgnoredURL field.")
-            Setup.AddIgnoredURL(CurrentServerName, "0", "0", CBool("True"))
+            Setup.AddIgnoredURL(CurrentServerName, "0", "0", True)
             Setup.UpdateInstallLogFile("Finished adding IgnoredURL field.")
 
             Setup.UpdateInstallLogFile("Started AddPrivilegedAccountACL_For_NotRequired.")
@@ -501,16 +501,16 @@ Partial Class setup_systemsettings
         ' kept. Share one becomes Secret1 (written to web.config) and share two becomes Secret3
         ' (written to the SystemSettings table). JoinSplitSecrets recombines exactly this pair.
         MySplitStringArray = SecretSplitter.SplitMessage(MyKey, 2, 3)
-        Dim s As Object
+        Dim s As String
 
         For Each s In MySplitStringArray
 
             If i = 0 Then
-                HttpContext.Current.Session("Secret1") = CType(s, String)
+                HttpContext.Current.Session("Secret1") = s
             End If
 
             If i = 1 Then
-                HttpContext.Current.Session("Secret3") = CType(s, String)
+                HttpContext.Current.Session("Secret3") = s
             End If
 
             i = i + 1
@@ -523,16 +523,16 @@ Partial Class setup_systemsettings
         ' Same 2-of-3 split for the HMAC key. Share one becomes Secret2 in web.config and share
         ' two becomes Secret4 in the database.
         MySplitStringArray2 = SecretSplitter.SplitMessage(MyKey2, 2, 3)
-        Dim s2 As Object
+        Dim s2 As String
         i = 0
 
         For Each s2 In MySplitStringArray2
             If i = 0 Then
-                HttpContext.Current.Session("Secret2") = CType(s2, String)
+                HttpContext.Current.Session("Secret2") = s2
             End If
 
             If i = 1 Then
-                HttpContext.Current.Session("Secret4") = CType(s2, String)
+                HttpContext.Current.Session("Secret4") = s2
             End If
 
             i = i + 1
@@ -631,8 +631,8 @@ Partial Class setup_systemsettings
         config = System.Web.Configuration.WebConfigurationManager.OpenWebConfiguration("~")
         appSettings = TryCast(config.GetSection("appSettings"), AppSettingsSection)
 
-        Secret1 = CStr(appSettings.Settings("Secret1").Value.ToString)
-        Secret2 = CStr(appSettings.Settings("Secret2").Value.ToString)
+        Secret1 = appSettings.Settings("Secret1").Value.ToString
+        Secret2 = appSettings.Settings("Secret2").Value.ToString
 
         ' Storing Secrets in Sessions
         HttpContext.Current.Session("Secret1") = Secret1
@@ -714,8 +714,8 @@ Partial Class setup_systemsettings
         appSettings = TryCast(config.GetSection("appSettings"), AppSettingsSection)
 
         ' Joining Encryption Key FIPS
-        Secret1 = CStr(appSettings.Settings("Secret1").Value.ToString)
-        Secret2 = CStr(appSettings.Settings("Secret2").Value.ToString)
+        Secret1 = appSettings.Settings("Secret1").Value.ToString
+        Secret2 = appSettings.Settings("Secret2").Value.ToString
 
         HttpContext.Current.Session("Secret1") = Secret1
         HttpContext.Current.Session("Secret2") = Secret2
@@ -742,7 +742,7 @@ Partial Class setup_systemsettings
         ' EncryptionKey
         Dim MySplitStringArray As IEnumerable(Of String)
         Dim MyKey As String
-        Dim s As Object
+        Dim s As String
 
         Dim Secret1 As String = ""
         Dim Secret3 As String = ""
@@ -755,11 +755,11 @@ Partial Class setup_systemsettings
             For Each s In MySplitStringArray
 
                 If i = 0 Then
-                    Secret1 = CType(s, String)
+                    Secret1 = s
                 End If
 
                 If i = 1 Then
-                    Secret3 = CType(s, String)
+                    Secret3 = s
                 End If
 
                 i = i + 1
@@ -831,7 +831,7 @@ Partial Class setup_systemsettings
         ' HashKey
         Dim MySplitStringArray As IEnumerable(Of String)
         Dim MyKey As String
-        Dim s As Object
+        Dim s As String
 
         Dim Secret1 As String = ""
         Dim Secret2 As String = ""
@@ -844,11 +844,11 @@ Partial Class setup_systemsettings
             For Each s In MySplitStringArray
 
                 If i = 0 Then
-                    Secret1 = CType(s, String)
+                    Secret1 = s
                 End If
 
                 If i = 1 Then
-                    Secret2 = CType(s, String)
+                    Secret2 = s
                 End If
 
                 i = i + 1
@@ -951,11 +951,11 @@ Partial Class setup_systemsettings
 
         ElseIf AuthenticateAccount1(ADDomainNetBIOS) Then
             Dim verificationString As String = "ShowVerifyStatus1('UserName and Password matches');"
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", verificationString.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", verificationString, True)
 
         Else
             Dim verificationString As String = "ShowVerifyStatus1('Domain or Account not found, or UserName/Password do not match.');"
-            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", verificationString.ToString(), True)
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "ShowMessage", verificationString, True)
 
         End If
 
@@ -970,7 +970,7 @@ Partial Class setup_systemsettings
     Function AuthenticateAccount1(ADDomainNetBIOS As String) As Boolean
 
         Dim ADDomainName As String = ""
-        Dim ADAuthenticationType As Integer = 1
+        Dim ADAuthenticationType As AuthenticationTypes = AuthenticationTypes.Secure
         Dim Success As Boolean = False
         Dim ADArray As String()
         Dim strUsername As String
@@ -988,16 +988,15 @@ Partial Class setup_systemsettings
             ADDomainName = Passwordstate.ActiveDirectory.GetDomainFQDN(LCase(ADDomainLDAP.Text))
 
             If LDAP.SelectedValue = "False" Then
-                ADAuthenticationType = 2
+                ADAuthenticationType = AuthenticationTypes.SecureSocketsLayer
                 ' When LDAP is "False", the connection switches to port 636 with
-                ' AuthenticationTypes value 2 (SecureSocketsLayer). Otherwise value 1 (Secure) is
-                ' used on the default port.
+                ' SecureSocketsLayer. Otherwise Secure is used on the default port.
                 ADDomainName = ADDomainName & ":636"
             End If
 
 
             strUsername = LCase(WindowsSyncUserID.Text)
-            de = New DirectoryEntry("LDAP://" & ADDomainName, strUsername, WindowsSyncPassword.Text, CType(ADAuthenticationType, AuthenticationTypes))
+            de = New DirectoryEntry("LDAP://" & ADDomainName, strUsername, WindowsSyncPassword.Text, ADAuthenticationType)
 
             Using de
 
