@@ -833,8 +833,8 @@ Partial Class setup_systemsettings
         Dim MyKey As String
         Dim s As String
 
-        Dim Secret1 As String = ""
         Dim Secret2 As String = ""
+        Dim Secret4 As String = ""
 
         Try
 
@@ -844,11 +844,11 @@ Partial Class setup_systemsettings
             For Each s In MySplitStringArray
 
                 If i = 0 Then
-                    Secret1 = s
+                    Secret2 = s
                 End If
 
                 If i = 1 Then
-                    Secret2 = s
+                    Secret4 = s
                 End If
 
                 i = i + 1
@@ -860,7 +860,7 @@ Partial Class setup_systemsettings
             Dim SecretMessageBuilder2 As StringBuilder
 
             SecretMessageBuilder2 = New StringBuilder
-            SecretMessageBuilder2.AppendLine(Secret1).AppendLine(Secret2)
+            SecretMessageBuilder2.AppendLine(Secret2).AppendLine(Secret4)
 
             RecoveredHashKey = SecretCombiner.Combine(SecretMessageBuilder2.ToString)
             RecoveredHashKeyAsString = RecoveredHashKey.RecoveredTextString
@@ -884,8 +884,8 @@ Partial Class setup_systemsettings
 
         ' HashKey
         Dim MyKey As String
-        Dim Secret1 As String = ""
         Dim Secret2 As String = ""
+        Dim Secret4 As String = ""
         Dim HashKeyLength As Integer
         Dim HashHalfwayPoint As Integer
         Dim RecoveredHashKey As String
@@ -896,9 +896,9 @@ Partial Class setup_systemsettings
             HashKeyLength = MyKey.Length
             HashHalfwayPoint = HashKeyLength \ 2
 
-            Secret1 = MyKey.Substring(0, HashHalfwayPoint)
-            Secret2 = MyKey.Substring(HashHalfwayPoint)
-            RecoveredHashKey = Secret1 + Secret2
+            Secret2 = MyKey.Substring(0, HashHalfwayPoint)
+            Secret4 = MyKey.Substring(HashHalfwayPoint)
+            RecoveredHashKey = Secret2 + Secret4
 
             HttpContext.Current.Session("Test_EncryptionKey") = Crypto.ToHexBytes(RecoveredHashKey)
             HttpContext.Current.Session.Remove("Test_EncryptionKey")
